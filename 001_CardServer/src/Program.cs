@@ -10,6 +10,9 @@ namespace Card_Server
         static void Main(string[] args)
         {
             testPlayer.GetPlayerStats().Wait();
+            System.Timers.Timer timer = new System.Timers.Timer(1000);
+            timer.Elapsed += OnTimerElapsed;
+            timer.Start();
             Console.WriteLine("Press any key to continue...");
             Console.ReadKey(true);
         }
