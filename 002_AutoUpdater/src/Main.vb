@@ -8,6 +8,7 @@ Public Class Main
     Dim ChangeLog As String = ""
 
     Private Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ButtonStart.BringToFront()
         Dim args() As String = Environment.GetCommandLineArgs()
         If args.Count = 2 Then
             Dim Info() As String = GetUpdateInfo(args.Last()).Split(vbNewLine)
