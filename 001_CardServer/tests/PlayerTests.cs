@@ -59,11 +59,11 @@ namespace CardServer.Tests
         }
 
         [Fact]
-        public void StatsOfAStoredPlayerAreFetchedAndShown()
+        public async Task StatsOfAStoredPlayerAreFetchedAndShown()
         {
             server.Post("stats", "{\"player\":\"PlayerOne\",\"games_played\":12,\"games_won\":5,\"daily_spin\":true}");
             var player = new Player("PlayerOne");
-            player.GetPlayerStats().Wait();
+            await player.GetPlayerStats();
             Assert.Equal(12, player.stats.games_played);
             Assert.Contains("games_won: 5\npresidentent_wins: 0\ncoins: 0\ndaily_spin: True\n", output.ToString());
         }
