@@ -23,9 +23,9 @@ Public Class Main
     End Sub
 
     Private Shared Function GetUpdateInfo(ByVal Url As String) As String
-        Dim client As New Net.WebClient()
-        Dim reader As New StreamReader(client.OpenRead(Url))
-        Return reader.ReadToEnd()
+        Using client As New Net.WebClient(), reader As New StreamReader(client.OpenRead(Url))
+            Return reader.ReadToEnd()
+        End Using
     End Function
 
     Public Shared Function CheckUpdate(ByVal Url As String, ByVal Version As Integer) As Boolean
