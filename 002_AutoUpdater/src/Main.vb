@@ -85,7 +85,8 @@ Public Class Main
                         Throw New IOException("Archive entry is outside the extraction folder: " & entry.FullName)
                     End If
 
-                    entry.ExtractToFile(entryPath, True)
+                    Directory.CreateDirectory(Path.GetDirectoryName(entryPath))
+                    If entry.Name <> "" Then entry.ExtractToFile(entryPath, True)
 
                     index += 1
                     Await Task.Delay(100)
@@ -94,11 +95,11 @@ Public Class Main
 
             ProgressBar1.Value = CInt(45)
 
-            Dim files As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(zipdir)
+            Dim files As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(zipdir, FileIO.SearchOption.SearchAllSubDirectories)
             index = 0
             count = files.Count
             For Each file As String In files
-                Dim filename As String = My.Computer.FileSystem.GetFileInfo(file).Name
+                Dim filename As String = file.Substring(extractRoot.Length)
                 LabelStatus.Text = "Copying " & filename & "..."
                 ProgressBar1.Value = CInt(45.0 + (50 * index) / count)
                 Dim targetPath As String = Path.Combine(Application.StartupPath, filename)

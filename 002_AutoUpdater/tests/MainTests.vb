@@ -30,7 +30,7 @@ Public Class MainTests
     End Sub
 
     <Fact>
-    Public Sub StartUpdateCopiesTheZipsFilesBesideTheExe()
+    Public Sub StartUpdateCopiesTheZipsFilesAndFoldersBesideTheExe()
         Dim app As String = Directory.CreateDirectory(Path.Combine(folder, "app")).FullName
         For Each built As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
             File.Copy(built, Path.Combine(app, Path.GetFileName(built)))
@@ -38,6 +38,7 @@ Public Class MainTests
         Dim content As String = Directory.CreateDirectory(Path.Combine(folder, "content")).FullName
         File.WriteAllText(Path.Combine(content, "one.txt"), "1")
         File.WriteAllText(Path.Combine(content, "two.txt"), "2")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(content, "sub")).FullName, "three.txt"), "3")
         ZipFile.CreateFromDirectory(content, Path.Combine(folder, "update.zip"))
 
         Dim updater As Process = Start("mono", """" & Path.Combine(app, "AutoUpdater.exe") & """ " & InfoAddress(New Uri(Path.Combine(folder, "update.zip")).AbsoluteUri))
@@ -45,6 +46,7 @@ Public Class MainTests
         Assert.True(updater.WaitForExit(60000))
         Assert.Equal("1", File.ReadAllText(Path.Combine(app, "one.txt")))
         Assert.Equal("2", File.ReadAllText(Path.Combine(app, "two.txt")))
+        Assert.Equal("3", File.ReadAllText(Path.Combine(app, "sub", "three.txt")))
     End Sub
 
 End Class
