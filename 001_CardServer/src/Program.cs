@@ -30,14 +30,14 @@ namespace Card_Server
                 case UpdatedValues.ValuesTypes.DealedCards:
                     for (int i = 0; i < update.cards.Length; i++)
                     {
-                        Console.WriteLine((int)update.cards[i]);
+                        Console.WriteLine(update.cards[i]);
                     }
                     break;
 
                 case UpdatedValues.ValuesTypes.CardsThrown:
                     for (int i = 0; i < update.cards.Length; i++)
                     {
-                        Console.WriteLine((int)update.cards[i]);
+                        Console.WriteLine(update.cards[i]);
                     }
                     break;
 
