@@ -93,7 +93,7 @@ Public Class Main
                 Next
             End Using
 
-            ProgressBar1.Value = CInt(45)
+            ProgressBar1.Value = 45
 
             Dim files As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(zipdir, FileIO.SearchOption.SearchAllSubDirectories)
             index = 0
